@@ -1,0 +1,60 @@
+Imports zenrazoSDK.Trees
+
+Public Class zenrazoTreeView
+
+  Public TreeContent As String
+  Private objTree As TrainOfTrainsOfTrainsOfStrings
+
+  Private Sub PopulateTreeControl(ByVal Content As String, ByVal StartNode As TreeNodeCollection)
+
+  End Sub
+
+  Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
+    Me.Close()
+  End Sub
+
+  Private Sub zenrazoTreeView_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    If TreeContent Is Nothing Then TreeContent = String.Empty
+
+    ' The tree stays hidden while its nodes are cleared and rebuilt.
+    TreeViewControl.Hide()
+    TreeViewControl.Nodes.Clear()
+    PopulateTreeControl(TreeContent, TreeViewControl.Nodes)
+    TreeViewControl.Show()
+
+
+  End Sub
+
+  Private Sub zenrazoTreeView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+
+    Dim minFormSize As Size
+
+    minFormSize = New Size
+    With minFormSize
+      .Width = 300
+      .Height = 300
+    End With
+    ' Assigning Me.Size here raises Resize again; the nested call finds the size already clamped
+    ' to 300 and changes nothing.
+    If Me.Size.Width < minFormSize.Width Then Me.Size = New Size(minFormSize.Width, Me.Size.Height)
+    If Me.Size.Height < minFormSize.Height Then Me.Size = New Size(Me.Size.Width, minFormSize.Height)
+
+
+    Dim currentFormSize As Size
+
+    currentFormSize = New Size
+    With currentFormSize
+      .Width = Me.Size.Width
+      .Height = Me.Size.Height
+    End With
+
+    ' Offsets match the designer layout at 300x300: tree 268x223, buttons at y 241, Cancel at x
+    ' 176.
+    Me.TreeViewControl.Size = New Size(currentFormSize.Width - 32, currentFormSize.Height - 77)
+    Me.ButtonChoose.Location = New Point(12, currentFormSize.Height - 59)
+    Me.ButtonCancel.Location = New Point(currentFormSize.Width - 124, currentFormSize.Height - 59)
+
+    'Назначаем минимальный размер всей форме
+  End Sub
+
+End Class
