@@ -91,8 +91,7 @@ Public Module FileDialogs
             If Multiselect Then
                 GetExistingFileNameCore = myOpenFileDialog.FileNames
             Else
-                ReDim GetExistingFileNameCore(1)
-                GetExistingFileNameCore(0) = myOpenFileDialog.FileName
+                GetExistingFileNameCore = New String() {myOpenFileDialog.FileName}
             End If
             Exit Function
         Else

@@ -172,7 +172,7 @@ Public Class frmRasterize
     TxtResolution.Enabled = False
 
     ' Отбросить расширение «.gdb»
-    strGDBFileName = Left(strGDBFileName, strGDBFileName.Length - 4)
+    strGDBFileName = Microsoft.VisualBasic.Left(strGDBFileName, strGDBFileName.Length - 4)
 
     Try
       Head.ReloadGDB()

@@ -1,0 +1,27 @@
+''' <summary>
+''' The main window. Once shown, it opens the layout dialog for as long as each showing queues a
+''' job, then rasterizes the queued jobs in order; its title tells the progress.
+''' </summary>
+Public Class MainForm
+    Inherits Form
+
+    Public Sub New()
+        Me.Text = constAppTitle
+    End Sub
+
+    Public Sub TitleSay(ByVal Message As String)
+        Me.Text = Message
+        Me.Refresh()
+    End Sub
+
+    Private Sub MainForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Dim intJobsBefore As Integer
+        Do
+            intJobsBefore = colJobs.Count
+            objRasterizeForm.ShowDialog()
+        Loop While colJobs.Count > intJobsBefore
+        For intJobCounter = 1 To colJobs.Count
+            RasterizeLayout(colJobs(intJobCounter - 1))
+        Next
+    End Sub
+End Class
