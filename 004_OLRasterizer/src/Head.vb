@@ -72,7 +72,7 @@ Public Module Head
     Private Sub IMExecute(ByVal IMVerb As String, ByVal IMParameters As String)
         Dim objIMProcess As Process
         Dim objStartInfo As System.Diagnostics.ProcessStartInfo = New ProcessStartInfo
-        objStartInfo.FileName = IMVerb
+        objStartInfo.FileName = IMVerb.Trim(""""c)
         objStartInfo.Arguments = IMParameters
         objStartInfo.UseShellExecute = False
         objStartInfo.CreateNoWindow = True

@@ -15,6 +15,9 @@ Public Class MainForm
     End Sub
 
     Private Sub MainForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ' ImageMagick's own name for its folder; without it no strip is converted.
+        strIMExecutable = Environment.GetEnvironmentVariable("MAGICK_HOME")
+        If strIMExecutable Is Nothing Then strIMExecutable = String.Empty
         Dim intJobsBefore As Integer
         Do
             intJobsBefore = colJobs.Count

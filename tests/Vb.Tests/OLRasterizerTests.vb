@@ -1,0 +1,49 @@
+Imports Xunit
+Imports System.Drawing
+Imports OL_Rasterizer
+
+Public Class RasterizeLayoutTests
+
+    ''' <summary>
+    ''' Runs one job as MainForm does, on a copy of the sample database, through the GIS engine's
+    ''' stand-in and the ImageMagick scripts; returns the database's folder.
+    ''' </summary>
+    Private Shared Function RunJob(Layout As String, Resolution As Integer, Slower As Boolean) As String
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(Folder)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "City.gdb"), IO.Path.Combine(Folder, "City.gdb"))
+        Environment.SetEnvironmentVariable("TMP", Folder)
+        Head.strIMExecutable = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/ImageMagick"))
+        Head.intJobCounter = 1
+        Head.RasterizeLayout(New Head.RasterizeParameters With {
+            .strGDBFileName = IO.Path.Combine(Folder, "City"), .strLayoutName = Layout,
+            .intResolution = Resolution, .boolDoItSlower = Slower, .strRasterName = "raster"})
+        Return Folder
+    End Function
+
+    Private Shared Function PixelSize(FileName As String) As Size
+        Using Stream As New IO.FileStream(FileName, IO.FileMode.Open), Picture As Image = Image.FromStream(Stream, False, False)
+            Return Picture.Size
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub RasterizesALayoutToATiffAndALogBesideTheDatabase()
+        Dim Folder As String = RunJob("Город Энск", 100, False)
+        Assert.Equal(New Size(1169, 827), PixelSize(IO.Path.Combine(Folder, "raster.tif")))
+        Dim Log As String = IO.File.ReadAllText(IO.Path.Combine(Folder, "raster.txt"))
+        Assert.StartsWith("Растрирование началось", Log)
+        Assert.Contains("Растрирование завершено:", Log)
+        Assert.DoesNotContain("Ошибка", Log)
+        Assert.False(IO.Directory.Exists(IO.Path.Combine(Folder, "TMPRASTR")))
+    End Sub
+
+    <Theory>
+    <InlineData("Город Энск", 50, True, 585, 413)>
+    <InlineData("Панорама", 600, False, 33071, 709)>
+    Public Sub GluesStripsAndHalvesIntoTheWholeLayout(Layout As String, Resolution As Integer, Slower As Boolean, Width As Integer, Height As Integer)
+        Dim Folder As String = RunJob(Layout, Resolution, Slower)
+        Assert.Equal(New Size(Width, Height), PixelSize(IO.Path.Combine(Folder, "raster.tif")))
+    End Sub
+
+End Class
