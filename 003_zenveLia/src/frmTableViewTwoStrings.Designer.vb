@@ -63,6 +63,7 @@ Partial Class frmTableViewTwoStrings
         'ButtonAccept
         '
         Me.ButtonAccept.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonAccept.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonAccept.Location = New System.Drawing.Point(12, 233)
         Me.ButtonAccept.Name = "ButtonAccept"
         Me.ButtonAccept.Size = New System.Drawing.Size(100, 21)

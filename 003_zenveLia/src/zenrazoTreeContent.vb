@@ -41,13 +41,41 @@ Public Class zenrazoTreeContent
             End If
         End Set
     End Property
+    ''' <summary>
+    ''' The sub-items; Nothing for a child item.
+    ''' </summary>
+    Public ReadOnly Property SubTree() As ObjectModel.Collection(Of zenrazoTreeContent)
+        Get
+            Return colSubTree
+        End Get
+    End Property
+    ''' <summary>
+    ''' Reads this item and its sub-items, at any depth, from the XML that StoreToXML writes: an
+    ''' element item with the attributes checked, child and text, and an item element for each
+    ''' sub-item. IsChild stays as constructed.
+    ''' </summary>
     Public Sub PopulateFromXML(ByVal XML As String)
         If XML Is Nothing Then Exit Sub
-
+        Dim Element As XElement = XElement.Parse(XML)
+        Me.Checked = CBool(Element.@checked)
+        Me.Text = Element.@text
+        If Not IsChild Then
+            colSubTree.Clear()
+            For Each SubElement As XElement In Element.<item>
+                Dim SubItem As New zenrazoTreeContent(False, CBool(SubElement.@child), String.Empty)
+                SubItem.PopulateFromXML(SubElement.ToString)
+                colSubTree.Add(SubItem)
+            Next
+        End If
     End Sub
     Public Function StoreToXML() As String
-
-        Return String.Empty
+        Dim Element As XElement = <item checked=<%= Checked %> child=<%= IsChild %> text=<%= Text %>/>
+        If Not IsChild Then
+            For Each SubItem As zenrazoTreeContent In colSubTree
+                Element.Add(XElement.Parse(SubItem.StoreToXML))
+            Next
+        End If
+        Return Element.ToString
     End Function
 
 

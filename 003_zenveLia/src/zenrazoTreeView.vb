@@ -6,7 +6,37 @@ Public Class zenrazoTreeView
   Private objTree As TrainOfTrainsOfTrainsOfStrings
 
   Private Sub PopulateTreeControl(ByVal Content As String, ByVal StartNode As TreeNodeCollection)
+    If Content = String.Empty Then Exit Sub
+    Dim Root As New zenrazoTreeContent(False, False, String.Empty)
+    Root.PopulateFromXML(Content)
+    AddTreeNode(Root, StartNode)
+  End Sub
 
+  ''' <summary>
+  ''' Adds a node for Item, with its sub-items under it. The node's Tag holds the item, so that a
+  ''' check mark changed in the tree reaches the item.
+  ''' </summary>
+  Private Sub AddTreeNode(ByVal Item As zenrazoTreeContent, ByVal Nodes As TreeNodeCollection)
+    Dim Node As TreeNode = Nodes.Add(Item.Text)
+    Node.Tag = Item
+    Node.Checked = Item.Checked
+    If Not Item.IsChild Then
+      For Each SubItem As zenrazoTreeContent In Item.SubTree
+        AddTreeNode(SubItem, Node.Nodes)
+      Next
+    End If
+  End Sub
+
+  Private Sub TreeViewControl_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeViewControl.AfterCheck
+    CType(e.Node.Tag, zenrazoTreeContent).Checked = e.Node.Checked
+  End Sub
+
+  Private Sub ButtonChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonChoose.Click
+    ' The first node holds the root item, which carries the check marks of the whole tree.
+    If TreeViewControl.Nodes.Count > 0 Then
+      TreeContent = CType(TreeViewControl.Nodes(0).Tag, zenrazoTreeContent).StoreToXML
+    End If
+    Me.DialogResult = DialogResult.OK
   End Sub
 
   Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
