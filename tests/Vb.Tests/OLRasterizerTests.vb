@@ -2,6 +2,9 @@ Imports Xunit
 Imports System.Drawing
 Imports OL_Rasterizer
 
+' Head keeps its job in module fields and reports through forms: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class RasterizeLayoutTests
 
     ''' <summary>
