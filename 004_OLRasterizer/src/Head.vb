@@ -421,6 +421,7 @@ Public Module Head
 
             MainForm.TitleSay("Подготовка ...")
             dblCurrentArea = 0 : objEventLog = New urgcSDK.urgcEventLog
+            objTimeSpanPaint = TimeSpan.Zero : objTimeSpanGlueVertical = TimeSpan.Zero : objTimeSpanGlueHorizontal = TimeSpan.Zero
             ' strGDBFileName holds the path without ".gdb". The log is written beside the database
             ' and named after the raster.
             objEventLog.StartLog(My.Computer.FileSystem.GetFileInfo(strGDBFileName & _

@@ -23,6 +23,8 @@ Public Class MainForm
             intJobsBefore = colJobs.Count
             objRasterizeForm.ShowDialog()
         Loop While colJobs.Count > intJobsBefore
+        ' Shown with ShowDialog, so closing them did not dispose them.
+        objRasterizeForm.Dispose() : objRasterFileNameDialog.Dispose()
         For intJobCounter = 1 To colJobs.Count
             RasterizeLayout(colJobs(intJobCounter - 1))
         Next

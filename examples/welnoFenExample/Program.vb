@@ -9,9 +9,12 @@ Module Program
         Dim Engine As New zenrazoGDBEngine
         Dim Database As New zenrazoGDB
         Database.OpenGDB(Args(0))
-        For Each Layout As GDBEngineLib.GDBLayout In zenrazoGDB.GDB.Layouts
-            Console.WriteLine(Layout.Name & ": " & Layout.Width & " x " & Layout.Height & " cm")
-        Next
+        ' A refused database leaves zenrazoGDB.GDB empty: there is nothing to list.
+        If zenrazoGDB.GDB IsNot Nothing Then
+            For Each Layout As GDBEngineLib.GDBLayout In zenrazoGDB.GDB.Layouts
+                Console.WriteLine(Layout.Name & ": " & Layout.Width & " x " & Layout.Height & " cm")
+            Next
+        End If
         Database.CloseGDB()
         Engine.CloseGDBEngine()
     End Sub

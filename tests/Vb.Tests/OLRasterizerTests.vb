@@ -49,4 +49,11 @@ Public Class RasterizeLayoutTests
         Assert.Equal(New Size(Width, Height), PixelSize(IO.Path.Combine(Folder, "raster.tif")))
     End Sub
 
+    <Fact>
+    Public Sub EachJobsLogTotalsOnlyItsOwnTimes()
+        RunJob("Город Энск", 50, True)
+        Dim Log As String = IO.File.ReadAllText(IO.Path.Combine(RunJob("Город Энск", 100, False), "raster.txt"))
+        Assert.Contains(" Склейка вертикальных фрагментов заняла: 00:00:00" & vbCrLf, Log)
+    End Sub
+
 End Class
