@@ -18,19 +18,22 @@ Public Class Shutdown
 #Region "Platform Invoke Private Functions"
 
     <DllImport("kernel32.dll", EntryPoint:="GetCurrentProcess", SetLastError:=True)> _
-    Private Shared Function GetCurrentProcess() As UInteger
+    Private Shared Function GetCurrentProcess() As IntPtr
     End Function
     <DllImport("advapi32.dll", EntryPoint:="OpenProcessToken", SetLastError:=True)> _
     Private Shared Function OpenProcessToken _
-    (ByVal ProcessHandle As UInteger, ByVal DesiredAccess As UInteger, _
-    ByRef TokenHandle As UInteger) As UInteger
+    (ByVal ProcessHandle As IntPtr, ByVal DesiredAccess As UInteger, _
+    ByRef TokenHandle As IntPtr) As UInteger
     End Function
     <DllImport("advapi32.dll", EntryPoint:="LookupPrivilegeValue", SetLastError:=True)> _
     Private Shared Function LookupPrivilegeValue _
     (ByVal lpSystemName As String, ByVal lpName As String, ByRef lpLuid As UInteger) As UInteger
     End Function
+    <DllImport("kernel32.dll", EntryPoint:="CloseHandle", SetLastError:=True)> _
+    Private Shared Function CloseHandle(ByVal hObject As IntPtr) As UInteger
+    End Function
     Private Declare Function AdjustTokenPrivileges Lib "advapi32" _
-    (ByVal TokenHandle As UInteger, ByVal DisableAllPrivileges As UInteger, _
+    (ByVal TokenHandle As IntPtr, ByVal DisableAllPrivileges As UInteger, _
     ByRef NewState As TOKEN_PRIVILEGES, ByVal BufferLength As UInteger, _
     ByRef PreviousState As TOKEN_PRIVILEGES, ByRef ReturnLength As UInteger) As UInteger
     ''' <summary>
@@ -90,7 +93,7 @@ Public Class Shutdown
     ''' respond are forced to terminate.
     ''' </summary>
     Public Sub ExitWindows()
-        Dim TokenHandle As UInteger
+        Dim TokenHandle As IntPtr
         ' Both rights are needed because the token is read and then changed. Without
         ' TOKEN_ADJUST_PRIVILEGES, AdjustTokenPrivileges fails.
         Dim Result = OpenProcessToken(GetCurrentProcess(), _
@@ -112,6 +115,7 @@ Public Class Shutdown
                 ' may keep running briefly.
                 ExitWindowsEx(&H19, &H80040000UI)
             End If
+            CloseHandle(TokenHandle)
         End If
     End Sub
 

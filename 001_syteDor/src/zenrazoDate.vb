@@ -94,6 +94,9 @@ Public Class zenrazoDate
         Day = StringDay
         Month = StringMonth
         Year = StringYear
+        ' A two-digit year below CenturyThreshold falls in the 2000s, any other in the 1900s: with
+        ' 50, "24" gives 2024 and "99" gives 1999.
+        If StringYear.Length = 2 Then Year += If(Year < CenturyThreshold, 2000, 1900)
     End Sub
 
     ''' <summary>

@@ -48,6 +48,10 @@ Public Class ZenrazoDateTests
         Assert.True(First.IsEqual(Second))
         Second.ParseInputAsDate("8.3.2024", "ddmmyy", ".", 50)
         Assert.False(First.IsEqual(Second))
+        Second.ParseInputAsDate("07.03.24", "ddmmyy", ".", 50)
+        Assert.True(First.IsEqual(Second))
+        Second.ParseInputAsDate("07.03.99", "ddmmyy", ".", 50)
+        Assert.Equal("1999-03-07", Second.AsString("ddmmyy", "-", 50))
     End Sub
 
     <Theory>
