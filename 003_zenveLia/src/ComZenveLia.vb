@@ -108,8 +108,8 @@ Public Class ComZenveLia
             Messages.ErrorMessage(ex.Message, String.Empty)
         End Try
 
-        ' When no files match or the search fails, FileNames is not assigned, so the caller's
-        ' array keeps whatever it held before.
+        ' When no files match or the search fails, FileNames becomes a zero-length array.
+        ReDim FileNames(-1)
         If Not colResult Is Nothing Then
             If colResult.Count > 0 Then
                 ReDim FileNames(colResult.Count - 1)

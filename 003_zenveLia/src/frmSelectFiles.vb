@@ -63,11 +63,18 @@ Public Class frmSelectFiles
         ' Cleared first, so the list holds only the latest pick and never an accumulation of
         ' earlier ones.
         SelectedFiles.Clear()
-        Dim arrSelectedFiles() As String = FileDialogs.GetExistingFileNameMultiselect( _
+        Dim arrSelectedFiles() As String
+        Try
+            arrSelectedFiles = FileDialogs.GetExistingFileNameMultiselect( _
                                                 Me.Prompt, _
                                                 "Файлы типа " & Me.Extension & "|*" & Me.Extension, _
                                                 Me.InitFolder _
                                             )
+        Catch ex As Exception
+            ' Cancelling the dialog throws. Its message is shown and the form stays open.
+            Messages.ErrorMessage(ex.Message, String.Empty)
+            Exit Sub
+        End Try
         If arrSelectedFiles.Length > 0 Then
             Dim counter As Integer
             For counter = 0 To arrSelectedFiles.Length - 1
@@ -77,8 +84,9 @@ Public Class frmSelectFiles
             ' the next pick opens there.
             Me.InitFolder = My.Computer.FileSystem.GetFileInfo(arrSelectedFiles(0)).DirectoryName
         Else
-            ' Throwing skips Hide, so the form stays visible and SelectedFiles is left empty.
-            Throw New Exception("Не было выбрано ни одного файла.")
+            ' Leaving before Hide keeps the form visible, and SelectedFiles is left empty.
+            Messages.ErrorMessage("Не было выбрано ни одного файла.", String.Empty)
+            Exit Sub
         End If
         Me.Hide()
     End Sub
@@ -92,11 +100,16 @@ Public Class frmSelectFiles
                                             FileIO.SearchOption.SearchTopLevelOnly)
         ' The chosen folder replaces InitFolder before the search, so both this search and later
         ' dialogs use it.
-        Me.InitFolder = FileDialogs.GetFolderName( _
-                            Me.Prompt, _
-                            Me.InitFolder, _
-                            False _
-                        )
+        Try
+            Me.InitFolder = FileDialogs.GetFolderName( _
+                                Me.Prompt, _
+                                Me.InitFolder, _
+                                False _
+                            )
+        Catch ex As Exception
+            Messages.ErrorMessage(ex.Message, String.Empty)
+            Exit Sub
+        End Try
         colFiles = My.Computer.FileSystem.GetFiles( _
                         Me.InitFolder, _
                         option_real, _
@@ -108,7 +121,8 @@ Public Class frmSelectFiles
                 Me.SelectedFiles.Add(strFileName)
             Next strFileName
         Else
-            Throw New Exception("Не было выбрано ни одного файла.")
+            Messages.ErrorMessage("Не было выбрано ни одного файла.", String.Empty)
+            Exit Sub
         End If
         Me.Hide()
     End Sub

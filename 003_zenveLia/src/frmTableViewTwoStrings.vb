@@ -7,7 +7,7 @@ Public Class frmTableViewTwoStrings
     ''' Keeps the form at least 300 by 300 and fits the grid to it. For example, a 300 by 300 form
     ''' gives a 268 by 223 grid.
     ''' </summary>
-    Private Sub ButtonCancel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonCancel.Resize
+    Private Sub frmTableViewTwoStrings_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Dim smlSizeToSet As New Size 'С виду, так умолчальный конструктор.
         Dim winSizeToSet As New Size
         smlSizeToSet.Width = 300

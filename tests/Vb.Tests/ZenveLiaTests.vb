@@ -59,7 +59,7 @@ Public Class ComZenveLiaTests
     End Sub
 
     <Fact>
-    Public Sub ComGetFileNamesListsTheMatchesOrKeepsTheArray()
+    Public Sub ComGetFileNamesListsTheMatchesOrEmptiesTheArray()
         Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "sub"))
         IO.File.WriteAllText(IO.Path.Combine(Folder, "a.txt"), "a")
@@ -72,7 +72,7 @@ Public Class ComZenveLiaTests
         Library.ComGetFileNames(Folder, True, New String() {"*.txt"}, Names)
         Assert.Equal(2, Names.Length)
         Library.ComGetFileNames(Folder, True, New String() {"*.none"}, Names)
-        Assert.Equal(2, Names.Length)
+        Assert.Empty(Names)
     End Sub
 
 End Class
