@@ -45,7 +45,7 @@ Partial Class FormRasterFileName
         '
         'ButtonOK
         '
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.None
         Me.ButtonOK.Location = New System.Drawing.Point(227, 53)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.Size = New System.Drawing.Size(100, 21)

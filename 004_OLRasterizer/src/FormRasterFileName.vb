@@ -92,7 +92,7 @@ Public Class FormRasterFileName
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         TextBoxFileName.SelectAll()
-        If TextBoxFileName.SelectedText.Length > 0 Then
+        If TextBoxFileName.SelectedText.Trim.Length > 0 Then
             strFileName = TextBoxFileName.SelectedText.Trim
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Hide()

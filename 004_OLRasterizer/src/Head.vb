@@ -79,6 +79,7 @@ Public Module Head
         objStartInfo.WindowStyle = ProcessWindowStyle.Hidden
         objIMProcess = System.Diagnostics.Process.Start(objStartInfo)
         objIMProcess.WaitForExit()
+        objIMProcess.Dispose()
     End Sub
 
     'recursive subroutine, рекурсивная процедура
@@ -172,7 +173,7 @@ Public Module Head
                             objEventLog.LogEvent("GetImage lasted:", (Now - datTimeStart).ToString)
                             If strIMExecutable <> String.Empty Then
                                 ' This repeats until the BMP is gone. The BMP is deleted only once
-                                ' the TIF exists, so a conversion that leaves no TIF runs again.
+                                ' the TIF exists; a conversion that leaves no TIF ends the job.
                                 Do While My.Computer.FileSystem.FileExists(strTempFileName & ".bmp")
                                     'send file via ImageMagick to compression
                                     Try : datTimeStart = Now
@@ -190,6 +191,8 @@ Public Module Head
                                         Catch objIMFileException
                                             ' Try again ...
                                         End Try
+                                        If Not My.Computer.FileSystem.FileExists(strTempFileName & ".tif") Then _
+                                            Throw New Exception("Не создан файл «" & strTempFileName & ".tif».")
                                     Catch objIMException
                                         Throw New Exception("Magick555Ошибка конвертации временного файла в папке «" & _
                                                             strTempDirName & "»: " & vbCrLf & objIMException.Message)
@@ -465,7 +468,10 @@ Public Module Head
                 .FirstStringMustBeEmpty = True
                 .Prefix = strTempBaseDirectory
             End With
-            Do While My.Computer.FileSystem.DirectoryExists(objOrderedString2.FullString)
+            ' Until "\TMPRASTR" is appended, strTempBaseDirectory is the temporary folder itself or a
+            ' drive root, and no folder of this job exists yet.
+            Do While strTempBaseDirectory.Contains("\TMPRASTR") AndAlso _
+                My.Computer.FileSystem.DirectoryExists(objOrderedString2.FullString)
                 Try : My.Computer.FileSystem.DeleteDirectory(objOrderedString2.FullString, _
                 FileIO.DeleteDirectoryOption.DeleteAllContents) : Catch objEx As Exception : End Try
                 objOrderedString2.NextNumber()
@@ -477,6 +483,8 @@ Public Module Head
                 objEventLog.LogEvent("Ошибка исполнения:", objException.Message) _
             Else zenveLia.Messages.ErrorMessage("Задание " & intJobCounter & " из " & _
                 colJobs.Count & ": " & objException.Message, "Ошибка исполнения:")
+            ' A failed job's log is not the next job's.
+            objEventLog = Nothing
         End Try
 
         ' This runs on success and on failure, so the database is always closed after a job.
