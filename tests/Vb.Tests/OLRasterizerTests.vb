@@ -62,7 +62,7 @@ Public Class RasterizeLayoutTests
     Public Sub AJobRefusedBeforeItsLogStartsIsReportedAndKeepsTheTempFolder()
         Dim Folder As String = Nothing
         ' The first job fails once its log is started, the second on the free space check.
-        Dim Captions = AnswerMessageBoxes(Sub()
+        Dim Captions = CloseModalWindows(Sub()
                                               RunJob("Пустой", 100, False, "Пустой;0;0")
                                               Folder = RunJob("Весь свет", 600, False, "Весь свет;10000;10000")
                                           End Sub)
@@ -70,11 +70,29 @@ Public Class RasterizeLayoutTests
         Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "City.gdb")))
     End Sub
 
+End Class
+
+Public Class RasterFileNameDialogTests
+
+    <Fact>
+    Public Sub OKWithAnEmptyNameKeepsTheDialogOpen()
+        Using Dialog As New FormRasterFileName With {.MaxLengthOfName = 50}
+            Dialog.Show()
+            Assert.Equal({"Ошибка: не было задано имя файла"},
+                         CloseModalWindows(Sub() Dialog.AcceptButton.PerformClick()))
+            Assert.Equal(DialogResult.None, Dialog.DialogResult)
+        End Using
+    End Sub
+
+End Class
+
+Friend Module ModalWindows
+
     ''' <summary>
-    ''' Runs the action while a timer closes each modal window it opens, as a user answering a
-    ''' message box would; returns their captions.
+    ''' Runs the action while a timer closes each modal window it opens, as a user cancelling a
+    ''' dialog or answering a message box would; returns their captions.
     ''' </summary>
-    Friend Shared Function AnswerMessageBoxes(Action As Action) As List(Of String)
+    Friend Function CloseModalWindows(Action As Action) As List(Of String)
         Dim Captions As New List(Of String)
         Using Clicker As New Timer With {.Interval = 100}
             AddHandler Clicker.Tick, Sub()
@@ -88,18 +106,4 @@ Public Class RasterizeLayoutTests
         Return Captions
     End Function
 
-End Class
-
-Public Class RasterFileNameDialogTests
-
-    <Fact>
-    Public Sub OKWithAnEmptyNameKeepsTheDialogOpen()
-        Using Dialog As New FormRasterFileName With {.MaxLengthOfName = 50}
-            Dialog.Show()
-            Assert.Equal({"Ошибка: не было задано имя файла"},
-                         RasterizeLayoutTests.AnswerMessageBoxes(Sub() Dialog.AcceptButton.PerformClick()))
-            Assert.Equal(DialogResult.None, Dialog.DialogResult)
-        End Using
-    End Sub
-
-End Class
+End Module

@@ -54,6 +54,17 @@ Public Class TreeDialogTests
     End Sub
 
     <Fact>
+    Public Sub CancellingTheFilePickShowsAMessageAndKeepsTheFormOpen()
+        Using Picker As New frmSelectFiles
+            Picker.Show()
+            Dim Captions = CloseModalWindows(Sub() Find(Of Button)(Picker, "Несколько файлов в пределах одной папки").PerformClick())
+            Assert.Equal("Ошибка", Captions.Last)
+            Assert.True(Picker.Visible)
+            Assert.Empty(Picker.SelectedFiles)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableDialogAcceptReturnsOK()
         Using Dialog As New frmTableViewTwoStrings
             Dialog.Show()
