@@ -1,5 +1,4 @@
 using System;
-using System.Diagnostics;
 using Microsoft.VisualBasic;
 
 
@@ -20,11 +19,6 @@ namespace welnoFen
 		/// Shared by all instances; null means nothing is open.
 		/// </summary>
 		public static GDBGeoDatabase GDB;
-
-		[DebuggerNonUserCode]
-		public zenrazoGDB()
-		{
-		}
 
 
 		public void openNewGDB()
@@ -60,8 +54,8 @@ namespace welnoFen
 				{
 					// Drops the last four characters, so "C:\data\roads.gdb" becomes
 					// "C:\data\roads"; a name shorter than four characters throws
-					// OverflowException.
-					GDB = zenrazoGDBEngine.GDBEngine.OpenGDB(Strings.Left(strGDBname, checked(strGDBname.Length - 4)), gdbMode.gdbAdmin, string.Empty, string.Empty, string.Empty);
+					// ArgumentException.
+					GDB = zenrazoGDBEngine.GDBEngine.OpenGDB(Strings.Left(strGDBname, strGDBname.Length - 4), gdbMode.gdbAdmin, string.Empty, string.Empty, string.Empty);
 					return;
 				}
 				catch (Exception ex)
