@@ -53,7 +53,7 @@ Public Class FormRasterFileName
         'запрещаем вводить знаки
         Dim SymbolsDenied() As String = {"/", "\", ":", "*", "?", Chr(34), "<", ">", "|"}
         Dim bolAfterReplace As Boolean
-        Dim intF As Integer, strSymbolsPrhibited As String = String.Empty
+        Dim intF As Integer, strSymbolsProhibited As String = String.Empty
         bolAfterReplace = False
         For intF = 0 To SymbolsDenied.Length - 1
             While TextBoxFileName.Text.Contains(SymbolsDenied(intF))
@@ -62,13 +62,13 @@ Public Class FormRasterFileName
                 ' text already filtered.
                 TextBoxFileName.Text = TextBoxFileName.Text.Replace(SymbolsDenied(intF), String.Empty)
             End While
-            strSymbolsPrhibited = strSymbolsPrhibited & " " & SymbolsDenied(intF)
+            strSymbolsProhibited = strSymbolsProhibited & " " & SymbolsDenied(intF)
         Next
-        If bolAfterReplace = True Then zenveLia.Messages.ErrorMessage("Имя файла не должно содержать символов " & strSymbolsPrhibited, String.Empty)
+        If bolAfterReplace = True Then zenveLia.Messages.ErrorMessage("Имя файла не должно содержать символов " & strSymbolsProhibited, String.Empty)
 
         'запрещаем вводить строку имени файла большей длины, чем указано в intMaxLengthOfName
         If TextBoxFileName.Text.Length > intMaxLengthOfName Then
-            zenveLia.Messages.ErrorMessage("Имя файла не должно быть длиннее " & CStr(intMaxLengthOfName) & " символов.", String.Empty)
+            zenveLia.Messages.ErrorMessage("Имя файла не должно быть длиннее " & intMaxLengthOfName & " символов.", String.Empty)
             ' This also re-enters the handler, which then finds the text within the limit.
             TextBoxFileName.Text = Microsoft.VisualBasic.Left(TextBoxFileName.Text, intMaxLengthOfName)
         End If
@@ -83,7 +83,7 @@ Public Class FormRasterFileName
     End Sub
 
     Private Sub FormRasterFileName_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        Label1.Text = "Введите имя растрового файла (без пути и расширения) не длиннее " & CStr(intMaxLengthOfName) & " символов:"
+        Label1.Text = "Введите имя растрового файла (без пути и расширения) не длиннее " & intMaxLengthOfName & " символов:"
         TextBoxFileName.SelectAll()
         ' Replacing the selection raises TextChanged, so the initial name is filtered too.
         TextBoxFileName.SelectedText = Microsoft.VisualBasic.Left(strFileName, intMaxLengthOfName)
