@@ -153,14 +153,14 @@ Public Module Head
                         End Try
                         ' The region is in layout centimetres and is clamped to the layout,
                         ' because intXend and the strip bottom may lie beyond it.
-                        .SetPaintRegion(CDbl(intXstart), CDbl(intYcurrent), _
+                        .SetPaintRegion(intXstart, intYcurrent, _
                             Math.Min(intXend, dblLayoutWidth), Math.Min(intYcurrent + intYend1, dblLayoutHeight))
 
                         'save bitmap to file
                         strTempFileName = strTempDirName & _
                                 "\" & constTempFileName & _
                                 StrDup(constDecDigitsInName - CStr(intTileCounter).Length, "0") & _
-                                CStr(intTileCounter)
+                                intTileCounter
                         Try
                             datTimeStart = Now
                             .Paint()
@@ -221,8 +221,7 @@ Public Module Head
                     'we're unable to paint even one line! Memory is gone.
                     'check if tile is too wide
                     If intTempTileWidth <= 2 Then
-                        objException = New Exception("Недостаточно памяти: слишком большое разрешение (dpi) или размеры (см) макета.")
-                        Throw objException
+                        Throw New Exception("Недостаточно памяти: слишком большое разрешение (dpi) или размеры (см) макета.")
                     End If
                     'add sub-folders, call Rasterize on them
                     datTimeStart = Now : ReloadGDB()

@@ -19,7 +19,6 @@ Module Main
       Dim objGDBEngine As GDBEngineLib.IGDBEngine
       Dim objLayout As GDBEngineLib.IGDBLayout
       Dim objPainter As GDBEngineLib.IGDBLayoutPainter
-      Dim objTemp As Object
 
       'Получаем ссылку на геобазу с помощью серверного интерфейса OL4Win
       Dim strFileName As String
@@ -33,10 +32,9 @@ Module Main
       objPainter = objLayout.CreatePainter(GDBEngineLib.GdbGraphMediumTypes.gmtScreen)
 
       Dim strImageFileName As String = "C:\Documents and Settings\All Users\Application Data\ObjectLand\DEMO\" & IMAGE_FILE_NAME
-      objTemp = strImageFileName
       ' Paint must run before GetImage. Rasterize keeps the same order.
       objPainter.Paint()
-      objPainter.GetImage(GDBEngineLib.GDBGetImageTypes.glViewport, objTemp)
+      objPainter.GetImage(GDBEngineLib.GDBGetImageTypes.glViewport, strImageFileName)
 
       MsgBox("Изображение макета """ & objLayout.Name & """" & vbCrLf & _
           "сохранено в файл " & strImageFileName)

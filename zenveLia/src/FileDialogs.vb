@@ -84,7 +84,6 @@ Public Module FileDialogs
         End With
 
         GetExistingFileNameCore = New String() {}
-        Dim funcResult As System.Exception
         ' Any result other than OK goes to the exception below, so callers must catch it to tell
         ' cancel apart from a choice.
         If myOpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -95,8 +94,7 @@ Public Module FileDialogs
             End If
             Exit Function
         Else
-            funcResult = New System.Exception("Не был выбран файл.")
-            Throw funcResult
+            Throw New System.Exception("Не был выбран файл.")
         End If
     End Function
 
@@ -364,7 +362,6 @@ Public Module FileDialogs
         ' CheckFileExists is off, so a name that does not exist yet can be typed. Cancel or close
         ' throws instead of returning.
         Dim myOpenFileDialog As New OpenFileDialog()
-        Dim funcResult As System.Exception
         With myOpenFileDialog
             .AddExtension = True                            'Расширение к файлу добавляется автоматически
             .CheckFileExists = False                        'Проверка на существование файла
@@ -384,8 +381,7 @@ Public Module FileDialogs
             SaveFileDialog = myOpenFileDialog.FileName
             Exit Function
         Else
-            funcResult = New System.Exception("Не был выбран файл.")
-            Throw funcResult
+            Throw New System.Exception("Не был выбран файл.")
         End If
     End Function
 

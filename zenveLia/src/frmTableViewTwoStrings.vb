@@ -8,16 +8,13 @@ Public Class frmTableViewTwoStrings
     ''' gives a 268 by 223 grid.
     ''' </summary>
     Private Sub frmTableViewTwoStrings_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim smlSizeToSet As New Size 'С виду, так умолчальный конструктор.
-        Dim winSizeToSet As New Size
-        smlSizeToSet.Width = 300
-        smlSizeToSet.Height = 300
+        Dim minFormSize As New Size 'С виду, так умолчальный конструктор.
+        minFormSize.Width = 300
+        minFormSize.Height = 300
 
-        If Me.Size.Width < smlSizeToSet.Width Then Me.Size = New Size(smlSizeToSet.Width, Me.Size.Height)
-        If Me.Size.Height < smlSizeToSet.Height Then Me.Size = New Size(Me.Size.Width, smlSizeToSet.Height)
+        If Me.Size.Width < minFormSize.Width Then Me.Size = New Size(minFormSize.Width, Me.Size.Height)
+        If Me.Size.Height < minFormSize.Height Then Me.Size = New Size(Me.Size.Width, minFormSize.Height)
 
-        winSizeToSet.Width = Me.Size.Width
-        winSizeToSet.Height = Me.Size.Height
-        Me.DataGridViewTwoStrings.Size = New Size(winSizeToSet.Width - 32, winSizeToSet.Height - 77)
+        Me.DataGridViewTwoStrings.Size = New Size(Me.Size.Width - 32, Me.Size.Height - 77)
     End Sub
 End Class

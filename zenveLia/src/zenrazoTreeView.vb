@@ -70,19 +70,11 @@ Public Class zenrazoTreeView
     If Me.Size.Height < minFormSize.Height Then Me.Size = New Size(Me.Size.Width, minFormSize.Height)
 
 
-    Dim currentFormSize As Size
-
-    currentFormSize = New Size
-    With currentFormSize
-      .Width = Me.Size.Width
-      .Height = Me.Size.Height
-    End With
-
     ' Offsets match the designer layout at 300x300: tree 268x223, buttons at y 241, Cancel at x
     ' 176.
-    Me.TreeViewControl.Size = New Size(currentFormSize.Width - 32, currentFormSize.Height - 77)
-    Me.ButtonChoose.Location = New Point(12, currentFormSize.Height - 59)
-    Me.ButtonCancel.Location = New Point(currentFormSize.Width - 124, currentFormSize.Height - 59)
+    Me.TreeViewControl.Size = New Size(Me.Size.Width - 32, Me.Size.Height - 77)
+    Me.ButtonChoose.Location = New Point(12, Me.Size.Height - 59)
+    Me.ButtonCancel.Location = New Point(Me.Size.Width - 124, Me.Size.Height - 59)
 
     'Назначаем минимальный размер всей форме
   End Sub
